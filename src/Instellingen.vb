@@ -277,7 +277,7 @@ Public Class Instellingen
         Try
 
             ' Overwrites any existing ini.
-            Using sw As StreamWriter = New StreamWriter(My.Application.Info.DirectoryPath & "\" & "Estar.ini")
+            Using sw As StreamWriter = New StreamWriter(My.Application.Info.DirectoryPath & "\" & "ESTAR.ini")
 
                 sw.WriteLine(Me.recTags.NameProgram)
                 sw.WriteLine(Me.strNameProgram)
@@ -399,9 +399,11 @@ Public Class Instellingen
 
 SLUIT:
 
-        ' strFoutMeld holds only a LeesVeld message, so check failures are not shown twice.
+        ' strFoutMeld holds only a LeesVeld message, so check failures are not shown twice. A
+        ' missing tag closes the program like any other read failure.
         If blnFout = True And strFoutMeld <> "" Then
             MsgBox(strFoutMeld, MsgBoxStyle.Critical, "ESTAR")
+            blnSluit = True
         End If
 
     End Sub

@@ -794,9 +794,7 @@ Exeception_Label:
         dblWeightCover = BepaalWeightCover(dblCover)      ''Bepaal het WC 
         recReleveVerzamel.dblSomCoverWeights = recReleveVerzamel.dblSomCoverWeights + dblWeightCover
         If blnLog Then
-            ' This column uses Format directly, so its decimal sign follows the machine
-            ' culture rather than the output decimal setting.
-            strZin = strZin & strDelim & Format(dblWeightCover, strFormatCover) & strDelim
+            strZin = strZin & strDelim & EigenFormat(dblWeightCover, strFormatCover, strDecimalUitvoerfile) & strDelim
         End If
         'Begin met het logging gedeelte
         'lees de Ecological groups (L,S,M,H)
@@ -1081,7 +1079,7 @@ Exeception_Label:
         ' cover has been converted.
         blnFout = True
         strComa = 1.25
-        blnKomma = (strDecimalInput = ",")
+        blnKomma = (InStr(strComa, ",") > 0)
         strRegel = ""
         ''lees data in
         Call LeesRegel(sr, strRegel, blnFout)
@@ -1164,9 +1162,8 @@ Exeception_Label:
             GoTo Exception_Exit
         End If
         If Not (IsNumeric(strNumberFound)) Then GoTo Exception_Exit
-        ' Only the first "." or "," is swapped, to the configured input decimal sign, before
-        ' the culture-dependent conversion below. IsNumeric has already run on the unswapped
-        ' text.
+        ' Only the first "." or "," is swapped, to the machine's decimal sign, before the
+        ' culture-dependent conversion below. IsNumeric has already run on the unswapped text.
         If blnKomma = True Then
             If InStr(1, strNumberFound, ".") > 0 Then Mid(strNumberFound, InStr(1, strNumberFound, "."), 1) = ","
         Else
@@ -1281,7 +1278,6 @@ Exception_Exit:
                             & "weakly acid" & strDelimit _
                             & "alkaline" & strDelimit _
                             & "unknown" & strDelimit _
-                            & strDelimit _
                             & "indicator value R" & strDelimit _
                             & "Weight W_R" & strDelimit _
                             & "W_c.WR.R"

@@ -89,7 +89,7 @@ Public Class frmMain
             objCurves.LeesCurveData(blnSluit)
         End If
         If blnSluit = False Then
-            objIndicatoren.LeesKWRIndicatoren(blnFout)
+            objIndicatoren.LeesCYNORIOIndicatoren(blnFout)
 
         End If
     End Sub

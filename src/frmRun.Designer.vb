@@ -268,7 +268,7 @@ Partial Class frmRun
         Me.MaximizeBox = False
         Me.MinimizeBox = False
         Me.Name = "frmRun"
-        Me.Text = "Run"
+        Me.Text = "Process Data"
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
