@@ -3,8 +3,8 @@ Imports System.Reflection
 
 ''' <summary>
 ''' Answers the modal dialogs that the program shows while an action runs. A message box gets
-''' the given answer and its text is kept; any other modal form goes to the given handler. The
-''' timer ticks inside the dialog's own modal loop.
+''' the given answer and its text, read from Mono's message box form, is kept; any other modal
+''' form goes to the given handler. The timer ticks inside the dialog's own modal loop.
 ''' </summary>
 Friend Class Dialogen
 
