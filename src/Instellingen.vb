@@ -399,11 +399,9 @@ Public Class Instellingen
 
 SLUIT:
 
-        ' strFoutMeld holds only a LeesVeld message, so check failures are not shown twice. A
-        ' missing tag closes the program like any other read failure.
+        ' strFoutMeld holds only a LeesVeld message, so check failures are not shown twice.
         If blnFout = True And strFoutMeld <> "" Then
             MsgBox(strFoutMeld, MsgBoxStyle.Critical, "ESTAR")
-            blnSluit = True
         End If
 
     End Sub

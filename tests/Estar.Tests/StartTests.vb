@@ -38,15 +38,17 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub MissingIniTagClosesTheProgram()
+    Public Sub MissingIniTagIsReportedAndTheProgramGoesOn()
         Dim berichten As New List(Of String)
-        MetBestand("ESTAR.ini", IniZonder("[Logfile]"), Sub()
-                                                             Dim hoofd = Start(berichten)
-                                                             Assert.False(hoofd.Visible)
-                                                             Sluit(hoofd)
-                                                         End Sub)
+        Dim strIni = IniMet(IniZonder("[Logfile]"), "[Minimum Number Of Species]", "5")
+        MetBestand("ESTAR.ini", strIni, Sub()
+                                            Dim hoofd = Start(berichten)
+                                            Assert.True(hoofd.Visible)
+                                            Sluit(hoofd)
+                                        End Sub)
         Assert.Single(berichten)
         Assert.StartsWith("[Logfile] not found in ", berichten(0))
+        Assert.Equal("5", objInstellingen.MinimumNumberOfSpecies)
     End Sub
 
     <Fact>
