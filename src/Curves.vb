@@ -225,6 +225,8 @@ Public Class Curves
             blnTwoCurves = False
             'First find the start tag
             LeesRegel(sr, strRegel)
+            ' Only blank lines were left after the last curve.
+            If strRegel = "" Then Exit While
 
             If strRegel <> conststrTagCurveStart Then
                 blnFout = True

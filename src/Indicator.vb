@@ -357,8 +357,8 @@ Public Class Indicator
     Private Sub VulTag(ByVal lngPlaats As Long, ByVal lngVolgNummer As Long, ByVal strNaam As String)
         arrrecIndicatorTag(lngPlaats).strTagNaam = strNaam
         arrrecIndicatorTag(lngPlaats).lngTagVolgnummer = lngVolgNummer
-        ' -1 means no header column has been found for this tag. Tags are set to -1 only here, and
-        ' Initieer is called only from the constructor.
+        ' -1 means no header column has been found for this tag. Initieer runs in the constructor
+        ' and at the start of every read.
         arrrecIndicatorTag(lngPlaats).lngTagKolom = -1
     End Sub
     Public Sub LeesCYNORIOIndicatoren(ByRef blnFout As Boolean)
@@ -369,7 +369,8 @@ Public Class Indicator
         blnFout = False
         lngRegelNummer = 0
         blnFoutloosGelezen = False
-        ReDim arrrecIndicator(0)
+        ' Empties the list and the header columns of an earlier read.
+        Initieer()
         strDecimal = objInstellingen.LeverDecimaalCYNORIOIndicator
         strDelimiter = objInstellingen.LeverDelimiterCYNORIOIndicator
         Try
@@ -427,11 +428,11 @@ Public Class Indicator
             If My.Application.Info.Version.ToString() <> strRegel Then
                 blnFout = True
             Else
-                strFoutBericht = ""
+                strFoutBericht = "Not all the indicator fields were found"
                 Me.LeesRegel(sr, strRegel, blnFout)
                 If blnFout Then GoTo Melding
                 lngLaatsteKolom = InStr(1, strRegel, strDelimiter, CompareMethod.Text)
-                If lngLaatsteKolom = 0 Then GoTo Melding
+                If lngLaatsteKolom = 0 Then blnFout = True : GoTo Melding
                 ' A delimiter is added in front so every field lies between two delimiter
                 ' positions. For example, "Number;Name" becomes ";Number;Name". Position 1 is the
                 ' added ';' and the first field starts at 2.
@@ -510,6 +511,7 @@ Melding:
             ' The slot for the row being filled is added before parsing. SlaVeldOp always writes
             ' to index lngAantalndicatoren, and the count only rises at 473 after a complete row.
             ReDim Preserve arrrecIndicator(lngAantalndicatoren)
+            arrrecIndicator(lngAantalndicatoren).strName = ""
             lngLaatsteKolom = InStr(1, strRegel, strDelimiter, CompareMethod.Text)
             ' A line without a delimiter ends the loop, and no further lines are loaded.
             If lngLaatsteKolom = 0 Then Exit Do
@@ -526,11 +528,12 @@ Melding:
                     lngLaatsteKolom = lngKolom
                 End If
                 strVeld = strVeld.Trim
-                If blnCijfer Then
-                    ' Only the first '.' in the field is turned into ',' (or, at 466, the first
+                If lngVeldGevonden = arrrecIndicatorTag(1).lngTagKolom Then
+                    ' The Name field is text and keeps its periods and commas.
+                ElseIf blnCijfer Then
+                    ' Only the first '.' in the field is turned into ',' (or, below, the first
                     ' ',' into '.') before CDbl parses it in the current culture. With a comma
-                    ' culture, "0.75" becomes "0,75", which parses as 0.75. The Name field goes
-                    ' through the same swap.
+                    ' culture, "0.75" becomes "0,75", which parses as 0.75.
                     If InStr(1, strVeld, ".", CompareMethod.Text) > 0 Then Mid(strVeld, InStr(1, strVeld, ".", CompareMethod.Text), 1) = ","
                 Else
                     If InStr(1, strVeld, ",", CompareMethod.Text) > 0 Then Mid(strVeld, InStr(1, strVeld, ",", CompareMethod.Text), 1) = "."
@@ -542,7 +545,7 @@ Melding:
                 lngVeldGevonden = lngVeldGevonden + 1
                 ' The row is complete once the scan reaches the end of the line. If a row has
                 ' fewer fields than mapped columns, the missing fields keep their defaults (0, or
-                ' Nothing for the name) and the row still counts.
+                ' "" for the name) and the row still counts.
                 If lngLaatsteKolom = Len(strRegel) Then blnEenRegelGevonden = True
             Loop
             If blnEenRegelGevonden Then lngAantalndicatoren = lngAantalndicatoren + 1

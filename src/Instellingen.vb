@@ -316,6 +316,7 @@ Public Class Instellingen
 
             MsgBox("The file could not be written:", MsgBoxStyle.Critical, "Writing the Ini file")
             MsgBox(ex.Message)
+            blnFout = True
 
         End Try
 
@@ -793,8 +794,8 @@ Meldingen:
         'Minimum number of species 
         strFoutMeld = "No minimum number of species"
 
-        ' Checked first because CLng("") throws.
-        If Me.strMinimumNumberOfSpecies = "" Then
+        ' Checked first because CLng throws on "" and on any other text that is not a number.
+        If Not IsNumeric(Me.strMinimumNumberOfSpecies) Then
             GoTo FOUT
         End If
 

@@ -371,6 +371,7 @@ Module VerwerkData
                 If Not IsNumeric(strSpeciesNumber) Then
                     GoTo Exeception_Label
                 End If
+                blnUitslag = False
             Finally
                 If Not (srInvoer Is Nothing) Then
                     CType(srInvoer, System.IDisposable).Dispose()
@@ -379,7 +380,6 @@ Module VerwerkData
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "Processing data")
         End Try
-        blnUitslag = False
 Exeception_Label:
         ''Wrong data Problems
         VoorControle = Not (blnUitslag)

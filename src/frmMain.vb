@@ -68,7 +68,8 @@ Public Class frmMain
 
     Private Sub frmMain_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         'store the size and position of the main application
-        If Me.WindowState <> FormWindowState.Maximized Then
+        ' A maximized or minimized window has no position of its own to store.
+        If Me.WindowState = FormWindowState.Normal Then
             SaveSetting("EstarDotNet", "Settings", "MainLeft", CStr(Me.Left))
             SaveSetting("EstarDotNet", "Settings", "MainTop", CStr(Me.Top))
             SaveSetting("EstarDotNet", "Settings", "MainWidth", CStr(Me.Width))

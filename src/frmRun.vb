@@ -92,7 +92,7 @@ Public Class frmRun
             For i = 0 To (lngAantalOpties - 1)
                 ' Maps the shown label back to its value by text. Option Compare Text makes this
                 ' case-insensitive, and with duplicate labels the last match wins.
-                If cboCoverWeight.Items(cboCoverWeight.SelectedIndex) = CoverWeightOpties(i) Then
+                If cboCoverWeight.SelectedItem = CoverWeightOpties(i) Then
                     .WeightSpeciesCover = CoverWeightValues(i)
                 End If
             Next
@@ -159,8 +159,7 @@ Public Class frmRun
             '========================================================================================================
             For i = 0 To (lngAantalOpties - 1)
                 ' Selects the option whose value equals the stored weight. If none matches,
-                ' SelectedIndex stays -1 and later lookups of the selected item have no item to
-                ' read.
+                ' SelectedIndex stays -1, no option is read back and the stored weight stays.
                 If CoverWeightValues(i) = objInstellingen.WeightSpeciesCover Then
                     .SelectedIndex = CInt(i)
                 End If
@@ -279,7 +278,7 @@ Public Class frmRun
             .MinimumNumberOfSpecies = objIndicatoren.WisSpaties(txtMaskMinNumberSpecies.Text)
             ' Vul de values van WeightSpeciesCover. Deze wordt gebruikt bij het screenen
             For i = 0 To (lngAantalOpties - 1)
-                If cboCoverWeight.Items(cboCoverWeight.SelectedIndex) = CoverWeightOpties(i) Then
+                If cboCoverWeight.SelectedItem = CoverWeightOpties(i) Then
                     .WeightSpeciesCover = CoverWeightValues(i)
                 End If
             Next

@@ -94,7 +94,7 @@ Public Class frmSettings
 
     End Sub
 
-    Private Sub cboDelimiterOutputFile_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboDelimiterOutputFile.SelectedIndexChanged, cboCoverWeight.SelectedIndexChanged, cboDelimiterInputFile.SelectedIndexChanged, cboDecimalOutputFile.SelectedIndexChanged, cboDecimalIndicatorfiles.SelectedIndexChanged, cboDelimiterIndicatorFiles.SelectedIndexChanged
+    Private Sub cboDelimiterOutputFile_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboDelimiterOutputFile.SelectedIndexChanged, cboCoverWeight.SelectedIndexChanged, cboDelimiterInputFile.SelectedIndexChanged, cboDecimalOutputFile.SelectedIndexChanged, cboDecimalIndicatorfiles.SelectedIndexChanged, cboDelimiterIndicatorFiles.SelectedIndexChanged, cboDecimalInputFile.SelectedIndexChanged, cboSoortZoeken.SelectedIndexChanged, chkLogfile.CheckedChanged
 
         blnVeranderd = True
 
@@ -419,7 +419,7 @@ Public Class frmSettings
             For lngIndex1 As Long = 0 To lngAantal - 1
 
                 ' If no option text matches, WeightSpeciesCover keeps its previous value.
-                If cboCoverWeight.Items(cboCoverWeight.SelectedIndex) = strSoort(lngIndex1) Then
+                If cboCoverWeight.SelectedItem = strSoort(lngIndex1) Then
 
                     .WeightSpeciesCover = lngWeight(lngIndex1)
 

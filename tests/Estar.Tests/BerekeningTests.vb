@@ -146,6 +146,21 @@ Public Class BerekeningTests
     End Sub
 
     <Fact>
+    Public Sub MissingInputFileStopsTheRun()
+        Dim hoofd = Start()
+        Try
+            Dim strUitvoer = Path.Combine(Path.GetDirectoryName(TijdelijkBestand("result.csv")), "other.csv")
+            Dim blnFout As Boolean
+            Dim berichten = Dialogen.Tijdens(Sub() VerwerkData.Run(strUitvoer & ".in", strUitvoer, LogPad(strUitvoer), True, blnFout))
+            Assert.Single(berichten)
+            Assert.True(blnFout)
+            Assert.False(File.Exists(strUitvoer))
+        Finally
+            Sluit(hoofd)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub LogLineStandsUnderItsHeader()
         Dim hoofd = Start()
         Try

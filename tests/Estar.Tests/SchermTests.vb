@@ -52,6 +52,58 @@ Public Class SchermTests
     End Sub
 
     <Fact>
+    Public Sub SettingsAskBeforeLosingAnyChange()
+        Dim hoofd = Start()
+        Try
+            Dim wijzigingen As New List(Of Action(Of frmSettings)) From {
+                Sub(s) s.cboDecimalInputFile.SelectedItem = "Dot",
+                Sub(s) s.cboSoortZoeken.SelectedIndex = 1 - s.cboSoortZoeken.SelectedIndex,
+                Sub(s) s.chkLogfile.Checked = Not s.chkLogfile.Checked}
+            For Each wijzig In wijzigingen
+                hoofd.SettingsToolStripMenuItem.PerformClick()
+                Dim scherm = hoofd.MdiChildren.OfType(Of frmSettings)().Single()
+                wijzig(scherm)
+                Assert.Equal({"Leave without saving changes ?"}, Dialogen.Tijdens(Sub() scherm.cmdExit.PerformClick(), DialogResult.Yes))
+                Assert.Empty(hoofd.MdiChildren)
+            Next
+        Finally
+            Sluit(hoofd)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SettingsCheckRefusesAMinimumThatIsNoNumber()
+        Dim instellingen As New Instellingen
+        Dim blnGoed As Boolean = True
+        instellingen.MinimumNumberOfSpecies = "ten"
+        Assert.Equal({"No minimum number of species"}, Dialogen.Tijdens(Sub() blnGoed = instellingen.Controleer()))
+        Assert.False(blnGoed)
+    End Sub
+
+    <Fact>
+    Public Sub StoredWeightWithoutOptionLeavesTheScreensWorking()
+        Dim strIni = StartTests.IniMet(StartTests.IniZonder("[Logfile]"), "[Weight Species Cover]", "7")
+        MetBestand("ESTAR.ini", strIni, _
+            Sub()
+                Dim hoofd = Start()
+                Try
+                    hoofd.RunToolStripMenuItem.PerformClick()
+                    Dim scherm = hoofd.MdiChildren.OfType(Of frmRun)().Single()
+                    Assert.Equal(-1, scherm.cboCoverWeight.SelectedIndex)
+                    Assert.Equal({"No Input path chosen"}, Dialogen.Tijdens(Sub() scherm.cmdRun.PerformClick()))
+                    scherm.TextBox2.Text = "Example Company"
+                    Assert.Empty(Dialogen.Tijdens(Sub() scherm.CmdSettings.PerformClick()))
+                    scherm.Close()
+                    hoofd.SettingsToolStripMenuItem.PerformClick()
+                    Assert.Empty(Dialogen.Tijdens(Sub() hoofd.MdiChildren.OfType(Of frmSettings)().Single().cmdSave.PerformClick()))
+                    Assert.Equal("7", objInstellingen.WeightSpeciesCover)
+                Finally
+                    Sluit(hoofd)
+                End Try
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ProcessDataShowsSettingsSavesThemAndRefusesIncompleteRun()
         MetBestand("ESTAR.ini", Lees("ESTAR.ini"), _
             Sub()

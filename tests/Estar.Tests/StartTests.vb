@@ -7,13 +7,13 @@ Imports System.IO
 <Collection("Programma")>
 Public Class StartTests
 
-    Private Shared Function IniZonder(ByVal strTag As String) As String
+    Friend Shared Function IniZonder(ByVal strTag As String) As String
         Dim regels = Lees("ESTAR.ini").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).ToList()
         regels.RemoveRange(regels.IndexOf(strTag), 2)
         Return String.Join(vbLf, regels) & vbLf
     End Function
 
-    Private Shared Function IniMet(ByVal strIni As String, ByVal strTag As String, ByVal strWaarde As String) As String
+    Friend Shared Function IniMet(ByVal strIni As String, ByVal strTag As String, ByVal strWaarde As String) As String
         Dim regels = strIni.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
         regels(Array.IndexOf(regels, strTag) + 1) = strWaarde
         Return String.Join(vbLf, regels) & vbLf
@@ -32,9 +32,58 @@ Public Class StartTests
             Assert.Equal(lngSoorten, objIndicatoren.NumberOfIndicatores)
             Assert.True(objIndicatoren.FoutloosGelezen)
             Assert.Equal("10", objInstellingen.MinimumNumberOfSpecies)
+            ' A second read replaces the list instead of adding to it.
+            Dim blnFout As Boolean
+            Assert.Empty(Dialogen.Tijdens(Sub() objIndicatoren.LeesCYNORIOIndicatoren(blnFout)))
+            Assert.False(blnFout)
+            Assert.Equal(lngSoorten, objIndicatoren.NumberOfIndicatores)
         Finally
             Sluit(hoofd)
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub CurveFileMayEndWithBlankLines()
+        Dim berichten As New List(Of String)
+        MetBestand("Curves.txt", Lees("Curves.txt") & vbCrLf & " " & vbCrLf, _
+                   Sub()
+                       Dim hoofd = Start(berichten)
+                       Assert.True(hoofd.Visible)
+                       Sluit(hoofd)
+                   End Sub)
+        Assert.Empty(berichten)
+        Assert.Equal(7, objCurves.AantalCurves)
+    End Sub
+
+    <Fact>
+    Public Sub IndicatorNamesKeepTheirTextAndAShortRowLoads()
+        Dim berichten As New List(Of String)
+        Dim strLijst = Lees("Estar.csv").Replace(";Carex nigra;", ";Carex nigra, s.l.;") & "999;" & vbLf
+        MetBestand("Estar.csv", strLijst, Sub()
+                                              Dim hoofd = Start(berichten)
+                                              Sluit(hoofd)
+                                          End Sub)
+        Assert.Empty(berichten)
+        Dim lngRij As Long
+        Dim blnGevonden As Boolean
+        objIndicatoren.ZoekPlantOpNaam("Carex nigra, s.l.", lngRij, blnGevonden)
+        Assert.True(blnGevonden)
+        Assert.Equal("Carex nigra, s.l.", objIndicatoren.Name(lngRij))
+        objIndicatoren.ZoekPlantOpNummer(999, lngRij, blnGevonden)
+        Assert.Equal("", objIndicatoren.Name(lngRij))
+    End Sub
+
+    <Fact>
+    Public Sub IndicatorHeaderWithoutDelimiterIsRefused()
+        Dim berichten As New List(Of String)
+        Dim regels = Lees("Estar.csv").Split({vbLf}, StringSplitOptions.None)
+        regels(2) = regels(2).Replace(";", ",")
+        MetBestand("Estar.csv", String.Join(vbLf, regels), Sub()
+                                                               Dim hoofd = Start(berichten)
+                                                               Sluit(hoofd)
+                                                           End Sub)
+        Assert.Equal({"Not all the indicator fields were found"}, berichten)
+        Assert.False(objIndicatoren.FoutloosGelezen)
     End Sub
 
     <Fact>
