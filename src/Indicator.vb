@@ -509,7 +509,7 @@ Melding:
             If blnFout Then Exit Do
             lngRegelNummer = lngRegelNummer + 1
             ' The slot for the row being filled is added before parsing. SlaVeldOp always writes
-            ' to index lngAantalndicatoren, and the count only rises at 473 after a complete row.
+            ' to index lngAantalndicatoren, and the count only rises after a complete row.
             ReDim Preserve arrrecIndicator(lngAantalndicatoren)
             arrrecIndicator(lngAantalndicatoren).strName = ""
             lngLaatsteKolom = InStr(1, strRegel, strDelimiter, CompareMethod.Text)
@@ -803,7 +803,7 @@ OuWeg:
     End Sub
     ''' <summary>
     ''' The arrays must be sorted ascending through arrlngGetalVolgNr. The search works in sorted
-    ''' positions and converts the match to a record index at 722. If numbers repeat, any one of
+    ''' positions and converts the match to a record index at the end. If numbers repeat, any one of
     ''' them may be returned.
     ''' </summary>
     Private Sub ZoekGetalBinair(ByVal lngZoekNr As Long, ByVal lngAantal As Long, ByVal arrlngGetal() As Long, ByVal arrlngGetalVolgNr() As Long, ByRef lngPlaats As Long, ByRef blnGevonden As Boolean)
@@ -828,7 +828,7 @@ OuWeg:
         Do Until blnEinde
             blnGrens = False
             If lngZoekNr = arrlngGetal(arrlngGetalVolgNr(lngHuidige)) Then lngPlaats = lngHuidige
-            ' When two candidates remain, both are compared and the loop stops at 711.
+            ' When two candidates remain, both are compared and the loop stops after this pass.
             If lngMax - lngMin = 1 Then
                 If lngZoekNr = arrlngGetal(arrlngGetalVolgNr(lngMin)) Then lngPlaats = lngMin
                 If lngZoekNr = arrlngGetal(arrlngGetalVolgNr(lngMax)) Then lngPlaats = lngMax
