@@ -192,17 +192,17 @@ Module VerwerkData
                             srInvoer.Close()
                         Finally
                             If Not (srInvoer Is Nothing) Then
-                                CType(srInvoer, System.IDisposable).Dispose()
+                                srInvoer.Dispose()
                             End If
                         End Try
                     Finally
                         If Not (swUitvoer Is Nothing) Then
-                            CType(swUitvoer, System.IDisposable).Dispose()
+                            swUitvoer.Dispose()
                         End If
                     End Try
                 Finally
                     If Not (swLog Is Nothing) Then
-                        CType(swLog, System.IDisposable).Dispose()
+                        swLog.Dispose()
                     End If
                 End Try
             Catch ex As Exception
@@ -374,7 +374,7 @@ Module VerwerkData
                 blnUitslag = False
             Finally
                 If Not (srInvoer Is Nothing) Then
-                    CType(srInvoer, System.IDisposable).Dispose()
+                    srInvoer.Dispose()
                 End If
             End Try
         Catch ex As Exception
@@ -1050,9 +1050,9 @@ Exeception_Label:
 
         dblValue = 1
         If CDbl(objInstellingen.WeightSpeciesCover) = 2 Then
-            dblValue = CType(dblCover / 100, Double)
+            dblValue = dblCover / 100
         ElseIf CDbl(objInstellingen.WeightSpeciesCover) = 3 Then
-            dblValue = CDbl(0.5 + 0.0057 * dblCover)
+            dblValue = 0.5 + 0.0057 * dblCover
             If dblValue > 1 Then dblValue = 1
         End If
         Return dblValue
@@ -1475,9 +1475,9 @@ Exception_Exit:
 
         intTag = 0
         If InStr(strFormat, ",") > 0 Then
-            intTag = CType(InStr(strFormat, ","), Long)
+            intTag = InStr(strFormat, ",")
         Else
-            intTag = CType(InStr(strFormat, "."), Long)
+            intTag = InStr(strFormat, ".")
         End If
         If intTag > 0 Then Mid(strFormat, intTag, 1) = "."
         strGetal = Format(dblGetal, strFormat)

@@ -32,8 +32,7 @@ Public Class frmMain
             Exit Sub
         End If
 
-        ' ToonForm has no declared return type and returns Object, hence CBool.
-        If CBool(ToonForm("Settings")) Then
+        If ToonForm("Settings") Then
             frmSet = New frmSettings()
             frmSet.MdiParent = Me
             frmSet.Show()
@@ -49,7 +48,7 @@ Public Class frmMain
             Exit Sub
         End If
 
-        If CBool(ToonForm("Process Data")) Then
+        If ToonForm("Process Data") Then
             frmRunform = New frmRun()
             frmRunform.MdiParent = Me
             frmRunform.Show()
@@ -98,7 +97,7 @@ Public Class frmMain
     ''' <summary>
     ''' Returns True when no MDI child has the caption strFormNaam.
     ''' </summary>
-    Private Function ToonForm(ByVal strFormNaam As String)
+    Private Function ToonForm(ByVal strFormNaam As String) As Boolean
 
         'If form strFormNaam is open return false
         'if form strFormNaam is not open return true
