@@ -154,7 +154,6 @@ Public Class Curves
     Public Sub LeesCurveData(ByRef blnFout As Boolean)
         'Verwerkt de curve data
         blnFout = False
-        Dim lngTel As Long = 0
         Dim strDecimal As String = "." 'Punt of komma als decimaal teken
         Dim strDelimiter As String = ";"
 
@@ -189,7 +188,6 @@ Public Class Curves
                              ByVal strDecimal As String, ByRef blnFout As Boolean)
         'haalt de curve gegevens uit de curves data file
         'blnFout = true: er is iets mis gegaan
-        Dim blnTwoCurves As Boolean  ' true if the current curve has 2 parts
         Dim blnColonPoint As Boolean  ' true if Komma is used as decimal point
         Dim strRegel As String = ""
         Dim intStartPuntKomma As Integer = -1
@@ -222,7 +220,6 @@ Public Class Curves
 
         While Not sr.EndOfStream
             'end loop when end of file is reached
-            blnTwoCurves = False
             'First find the start tag
             LeesRegel(sr, strRegel)
             ' Only blank lines were left after the last curve.

@@ -365,9 +365,7 @@ Public Class Indicator
         Const strFoutmeld As String = "Reading Indicator file"
         Dim strDelimiter As String
         Dim strDecimal As String
-        Dim lngRegelNummer As Long
         blnFout = False
-        lngRegelNummer = 0
         blnFoutloosGelezen = False
         ' Empties the list and the header columns of an earlier read.
         Initieer()
@@ -484,8 +482,6 @@ Melding:
         Dim blnEenRegelGevonden As Boolean
         Dim lngLaatsteKolom As Integer
         Dim lngKolom As Integer
-        Dim strCijfer As String
-        Dim lngSpeelveld As Long
         Dim blnCijfer As Boolean
         Dim lngRegelNummer As Long
         Dim lngVeldGevonden As Long

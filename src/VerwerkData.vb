@@ -91,7 +91,6 @@ Module VerwerkData
         Dim strDelimitUitvoer As String
         Dim strDelimitInvoer As String
         Dim strDecimalInvoerData As String
-        Dim strInvoerRegel As String
         Dim strReleve As String
         Dim lngSpeciesNumber As Long
         Dim dblSpeciesCoverage As Double
@@ -140,7 +139,6 @@ Module VerwerkData
                         srInvoer = New System.IO.StreamReader(strInvoerPad)
                         Try
                             strReleve = ""
-                            strInvoerRegel = ""
                             Call SchrijfKopLogfile(swLog, strInvoerPad, strUitvoerPad, strKopRegelInvoerFile)
                             Call SchrijfKopUitvoerfile(swUitvoer, strDelimitUitvoer, strInvoerPad, strUitvoerPad, strKopRegelInvoerFile)
 
@@ -236,7 +234,6 @@ Module VerwerkData
         Dim intPos2 As Integer
         Dim intPos3 As Integer
         Dim srInvoer As System.IO.StreamReader
-        Dim lngCount As Long
         Dim blnFout As Boolean
         Dim strTemp As String
         Dim strDecimalInvoerData As String
@@ -252,7 +249,6 @@ Module VerwerkData
         intPos1 = 0
         intPos2 = 0
         intPos3 = 0
-        lngCount = 0
         blnFout = False
         ' blnUitslag starts True, so every jump to Exeception_Label returns False. Only
         ' reaching the line that sets it False makes the function return True.
