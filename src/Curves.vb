@@ -188,7 +188,7 @@ Public Class Curves
                              ByVal strDecimal As String, ByRef blnFout As Boolean)
         'haalt de curve gegevens uit de curves data file
         'blnFout = true: er is iets mis gegaan
-        Dim blnColonPoint As Boolean  ' true if Komma is used as decimal point
+        Dim blnKomma As Boolean  ' true if Komma is used as decimal point
         Dim strRegel As String = ""
         Dim intStartPuntKomma As Integer = -1
         Dim intEndPuntKomma As Integer = -1
@@ -197,9 +197,9 @@ Public Class Curves
 
         blnFout = False
 
-        'Read Colons or points and set or reset  settings of with or without colon
+        'Read commas or points and set or reset  settings of with or without comma
         strGetal = 1.25
-        blnColonPoint = (InStr(strGetal, ",", CompareMethod.Text) <> 0)
+        blnKomma = (InStr(strGetal, ",", CompareMethod.Text) <> 0)
 
         ' On an empty file LeesRegel leaves strRegel empty, so the name check fails.
         LeesRegel(sr, strRegel)
@@ -285,18 +285,18 @@ Public Class Curves
                         intEndPuntKomma = InStr(intStartPuntKomma + 1, strRegel, strDelimiter, CompareMethod.Text)
                         strGetal = Mid(strRegel, intStartPuntKomma + 1, intEndPuntKomma - (intStartPuntKomma + 1))
                         ' An empty field such as ";;" yields -99 from LeverWaarde.
-                        .arrdblWaarde1(.lngAantalPunten) = LeverWaarde(strGetal, blnColonPoint)
+                        .arrdblWaarde1(.lngAantalPunten) = LeverWaarde(strGetal, blnKomma)
 
 
                         intStartPuntKomma = intEndPuntKomma
                         intEndPuntKomma = InStr(intStartPuntKomma + 1, strRegel, strDelimiter, CompareMethod.Text)
                         strGetal = Mid(strRegel, intStartPuntKomma + 1, intEndPuntKomma - (intStartPuntKomma + 1))
-                        .arrdblWaarde2(.lngAantalPunten) = LeverWaarde(strGetal, blnColonPoint)
+                        .arrdblWaarde2(.lngAantalPunten) = LeverWaarde(strGetal, blnKomma)
 
                         intStartPuntKomma = intEndPuntKomma
                         intEndPuntKomma = InStr(intStartPuntKomma + 1, strRegel, strDelimiter, CompareMethod.Text)
                         strGetal = Mid(strRegel, intStartPuntKomma + 1, intEndPuntKomma - (intStartPuntKomma + 1))
-                        .arrdblWaarde3(.lngAantalPunten) = LeverWaarde(strGetal, blnColonPoint)
+                        .arrdblWaarde3(.lngAantalPunten) = LeverWaarde(strGetal, blnKomma)
 
 
                         If .blnTweeCurves Then
@@ -304,17 +304,17 @@ Public Class Curves
                             intStartPuntKomma = intEndPuntKomma
                             intEndPuntKomma = InStr(intStartPuntKomma + 1, strRegel, strDelimiter, CompareMethod.Text)
                             strGetal = Mid(strRegel, intStartPuntKomma + 1, intEndPuntKomma - (intStartPuntKomma + 1))
-                            .arrdblWaarde4(.lngAantalPunten) = LeverWaarde(strGetal, blnColonPoint)
+                            .arrdblWaarde4(.lngAantalPunten) = LeverWaarde(strGetal, blnKomma)
 
                             intStartPuntKomma = intEndPuntKomma
                             intEndPuntKomma = InStr(intStartPuntKomma + 1, strRegel, strDelimiter, CompareMethod.Text)
                             strGetal = Mid(strRegel, intStartPuntKomma + 1, intEndPuntKomma - (intStartPuntKomma + 1))
-                            .arrdblWaarde5(.lngAantalPunten) = LeverWaarde(strGetal, blnColonPoint)
+                            .arrdblWaarde5(.lngAantalPunten) = LeverWaarde(strGetal, blnKomma)
 
                             intStartPuntKomma = intEndPuntKomma
                             intEndPuntKomma = InStr(intStartPuntKomma + 1, strRegel, strDelimiter, CompareMethod.Text)
                             strGetal = Mid(strRegel, intStartPuntKomma + 1, intEndPuntKomma - (intStartPuntKomma + 1))
-                            .arrdblWaarde6(.lngAantalPunten) = LeverWaarde(strGetal, blnColonPoint)
+                            .arrdblWaarde6(.lngAantalPunten) = LeverWaarde(strGetal, blnKomma)
                         End If
 
                         .lngAantalPunten += 1

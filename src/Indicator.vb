@@ -553,7 +553,7 @@ Einde:
     Private Sub SlaVeldOp(ByVal lngHuidigeRegel As Long, ByVal strVeld As String, ByVal lngKolom As Long, _
                           ByRef blnFout As Boolean)
         Dim lngType As Long
-        Dim intHuidige As Object
+        Dim intHuidige As Integer
         Dim blnGevonden As Boolean
         Dim strFoutMeld As String = ""
 

@@ -59,7 +59,7 @@ Public Class Instellingen
     ''' <summary>
     ''' Written to the ini as True or False, and read back from that text.
     ''' </summary>
-    Private strLogfile As Boolean
+    Private blnLogfile As Boolean
 
     Private recTags As TagStructure
 
@@ -204,13 +204,13 @@ Public Class Instellingen
 
     Public Property Logfile() As Boolean
         Get
-            Return Me.strLogfile
+            Return Me.blnLogfile
         End Get
         Set(ByVal value As Boolean)
             If value = True Then
-                Me.strLogfile = True
+                Me.blnLogfile = True
             Else
-                Me.strLogfile = False
+                Me.blnLogfile = False
             End If
         End Set
     End Property
@@ -263,8 +263,7 @@ Public Class Instellingen
         Me.strDecimalOutputDataFile = conststrKomma
         ' The default here is 0, but ControleerGelezenIni replaces an illegal value with 1.
         Me.strSearchType = "0"
-        ' The string converts to the Boolean False.
-        Me.strLogfile = "False"
+        Me.blnLogfile = False
 
     End Sub
 
@@ -306,7 +305,7 @@ Public Class Instellingen
                 sw.WriteLine(Me.recTags.SearchType)
                 sw.WriteLine(Me.strSearchType)
                 sw.WriteLine(Me.recTags.Logfile)
-                sw.WriteLine(Me.strLogfile)
+                sw.WriteLine(Me.blnLogfile)
 
                 sw.Close()
 
@@ -371,7 +370,7 @@ Public Class Instellingen
                     If blnFout = True Then GoTo SLUIT
                     ' The value line must convert to a Boolean, such as True or False. Otherwise
                     ' the conversion throws and the Catch below handles it.
-                    Call Me.LeesVeld(srInput, Me.recTags.Logfile, Me.strLogfile, blnFout, strFoutMeld)
+                    Call Me.LeesVeld(srInput, Me.recTags.Logfile, Me.blnLogfile, blnFout, strFoutMeld)
                     If blnFout = True Then GoTo SLUIT
 
                 End With
@@ -720,13 +719,13 @@ Meldingen:
     ''' </summary>
     Public Function LeverWeightExtraUitvoerTekst() As String
 
-        Dim str1 As String = " "
+        Dim strTekst As String = " "
 
         If (Me.WeightSpeciesCover = "2") Or (Me.WeightSpeciesCover = "3") Then
-            str1 = "No physical soil- and water variables computed (only feasible weighing cover option 1: no weight (qualitative))"
+            strTekst = "No physical soil- and water variables computed (only feasible weighing cover option 1: no weight (qualitative))"
         End If
 
-        LeverWeightExtraUitvoerTekst = str1
+        LeverWeightExtraUitvoerTekst = strTekst
 
     End Function
 
@@ -750,7 +749,7 @@ Meldingen:
             .DecimalOutputDataFile = Me.strDecimalOutputDataFile
             .DelimiterOutputDataFile = Me.strDelimiterOutputDataFile
             .SearchType = Me.strSearchType
-            .Logfile = Me.strLogfile
+            .Logfile = Me.blnLogfile
 
         End With
 

@@ -621,7 +621,7 @@ Exeception_Label:
         Dim lngPlaats As Long
         Dim strEenheid As String
         Dim blnGeextrapoleerd As Boolean
-        Dim strTag As String
+        Dim strDelimiter As String
 
         lngPlaats = -1
         strEenheid = objCurves.CurveEenheid(lngCurveTel)
@@ -682,8 +682,8 @@ Exeception_Label:
         ' curve's format.
         strFormat = objCurves.CurveOutputFormat(lngCurveTel)
         ''Wijzig format afhankelijk van decimal
-        strTag = objInstellingen.LeverDelimiterOutput()
-        Select Case strTag
+        strDelimiter = objInstellingen.LeverDelimiterOutput()
+        Select Case strDelimiter
             Case ";"
                 If InStr(strFormat, ".") > 0 Then
                     Mid(strFormat, InStr(strFormat, "."), 1) = ","
@@ -980,15 +980,15 @@ Exeception_Label:
         Dim lngTel1 As Long
         Dim lngTel2 As Long
         Dim lngSize As Long
-        Dim strMessage As String
+        Dim strZoekNaam As String
 
         blnFound = False
-        strMessage = ""
+        strZoekNaam = ""
         If blnZoekOpSpeciesNaam Then
-            strMessage = strSpeciesName
-            objIndicatoren.WisSpaties(strMessage)
+            strZoekNaam = strSpeciesName
+            objIndicatoren.WisSpaties(strZoekNaam)
             For lngTel1 = 0 To (recNietGevondenSpecies.lngAantal - 1)
-                If recNietGevondenSpecies.arrstrSpeciesName(lngTel1) = strMessage Then
+                If recNietGevondenSpecies.arrstrSpeciesName(lngTel1) = strZoekNaam Then
                     blnFound = True
                 End If
                 If blnFound Then
@@ -1018,7 +1018,7 @@ Exeception_Label:
                     ReDim Preserve recNietGevondenSpecies.arrstrSpeciesNameOrig(lngSize)
                 End If
                 recNietGevondenSpecies.arrstrSpeciesNameOrig(recNietGevondenSpecies.lngAantal) = strSpeciesName
-                recNietGevondenSpecies.arrstrSpeciesName(recNietGevondenSpecies.lngAantal) = strMessage
+                recNietGevondenSpecies.arrstrSpeciesName(recNietGevondenSpecies.lngAantal) = strZoekNaam
             Else
                 lngSize = recNietGevondenSpecies.arrlngSpeciesNumber.Length
                 If recNietGevondenSpecies.lngAantal = (lngSize - 10) Then
@@ -1467,15 +1467,15 @@ Exception_Exit:
                                 , ByVal strDecimal As String) As String        ''fixed format to the local settings
 
         Dim strGetal As String
-        Dim intTag As Long
+        Dim lngPlaats As Long
 
-        intTag = 0
+        lngPlaats = 0
         If InStr(strFormat, ",") > 0 Then
-            intTag = InStr(strFormat, ",")
+            lngPlaats = InStr(strFormat, ",")
         Else
-            intTag = InStr(strFormat, ".")
+            lngPlaats = InStr(strFormat, ".")
         End If
-        If intTag > 0 Then Mid(strFormat, intTag, 1) = "."
+        If lngPlaats > 0 Then Mid(strFormat, lngPlaats, 1) = "."
         strGetal = Format(dblGetal, strFormat)
         If strDecimal = "." Then                        '' de decimal in het getal moet een . zijn 
             If InStr(strGetal, ",") > 0 Then
