@@ -47,7 +47,7 @@ Public Class Indicator
     ''' 25 fields. The tag array is declared with upper bound 25, which gives slots 0..25. Only
     ''' slots 0..24 are filled and searched.
     ''' </summary>
-    Private Const constlngAantalVelden As Long = 26 - 1
+    Private Const constlngAantalVelden As Long = 25
     Private arrrecIndicatorTag(constlngAantalVelden) As IndicatorTagStructure
     ''' <summary>
     ''' Valid records are 0..lngAantalndicatoren-1. Every index-based property uses this record
@@ -461,7 +461,7 @@ Public Class Indicator
                                 Exit Do
                             End If
                             lngPlaats = lngPlaats + 1
-                        Loop Until lngPlaats > 24
+                        Loop Until lngPlaats > constlngAantalVelden - 1
                     End If
                     lngVeldNummer = lngVeldNummer + 1
                     ' All 25 tags are found, so any columns further right are never examined.
